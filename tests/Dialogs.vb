@@ -1,0 +1,35 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Answers the next modal dialog: a Timer, started before the click, clicks the button with the
+''' given text on the first open form that is not the window itself.
+''' </summary>
+Module Dialogs
+   Function Answer(owner As Form, buttonText As String) As Timer
+      Dim t As New Timer With {.Interval = 300}
+      AddHandler t.Tick,
+         Sub()
+            For Each f As Form In Application.OpenForms
+               If f IsNot owner Then
+                  Dim b As Button = FindButton(f, buttonText)
+                  If b IsNot Nothing Then
+                     t.Stop()
+                     b.PerformClick()
+                     Exit For
+                  End If
+               End If
+            Next
+         End Sub
+      t.Start()
+      Return t
+   End Function
+
+   Private Function FindButton(c As Control, text As String) As Button
+      For Each child As Control In c.Controls
+         If TypeOf child Is Button AndAlso child.Text.Replace("&", "") = text Then Return CType(child, Button)
+         Dim found As Button = FindButton(child, text)
+         If found IsNot Nothing Then Return found
+      Next
+      Return Nothing
+   End Function
+End Module
