@@ -228,6 +228,7 @@ Public Class frmInstall
    End Sub
 
    Private Sub cmdInstallPPC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInstallPPC.Click
+      TEMP_PATH = txtTemp.Text
       CEAPPMGR_INI_FILE = PPC_INI_FILE
       writeLog("Install for Pocket PC")
 
@@ -238,6 +239,7 @@ Public Class frmInstall
    Private Sub cmdInstallPPC2002_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInstallPPC2002.Click
       Dim rval As MsgBoxResult
       Dim sMsgBox As String
+      TEMP_PATH = txtTemp.Text
       sMsgBox = "Do you wish to also install the eVB3 runtime environment?" & vbNewLine & vbNewLine
       sMsgBox += "Note: If this environment has previously been installed, it is not necessary to install it again."
 
@@ -263,6 +265,7 @@ Public Class frmInstall
    End Sub
 
    Private Sub cmdInstallWCE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInstallWCE.Click
+      TEMP_PATH = txtTemp.Text
       CEAPPMGR_INI_FILE = WIN_CE_INI_FILE
       writeLog("Install for Windows CE")
 
