@@ -24,14 +24,11 @@ Public Class DeviceInstallTests
    ''' ini file of each run, in order.
    ''' </summary>
    Private Shared Function Click(buttonName As String, Optional reply As String = Nothing) As (Status As String, Steps As String())
-      Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Path.GetRandomFileName)).FullName
-      Using frm As New frmInstall
-         frm.Show()
-         frm.txtTemp.Text = folder
+      Using frm As frmInstall = ShowOnNewFolder()
          Dim dialog As Timer = If(reply Is Nothing, Nothing, Answer(frm, reply))
          CType(frm.Controls(buttonName), Button).PerformClick()
          Assert.True(dialog Is Nothing OrElse Not dialog.Enabled, "no message box came")
-         Dim logFile As String = Path.Combine(folder, "FP10-Install.log")
+         Dim logFile As String = Path.Combine(frm.txtTemp.Text, "FP10-Install.log")
          Dim log As String() = If(File.Exists(logFile), File.ReadAllLines(logFile), {})
          Return (frm.txtStatus.Text,
                  log.Where(Function(l) l.StartsWith("Install ") OrElse l.StartsWith("Running: ")).Select(Function(l) Path.GetFileName(l.Trim(""""c))).ToArray())

@@ -1,12 +1,11 @@
 Public Class InstallWinTests
 
-   ''' <summary>The frmInstall wait loop checks msiexec only every 200 s, so this takes over 200 s.</summary>
+   ''' <summary>The frmInstall wait loop checks msiexec only every 200 s, so this can take over 200 s.</summary>
    <Fact>
    Sub InstallForWindows_WritesBundleAndLogAndShowsMsiExitCode()
-      Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Path.GetRandomFileName)).FullName
-      Using frm As New frmInstall
-         frm.Show()
-         frm.txtTemp.Text = folder
+      Dim folder As String
+      Using frm As frmInstall = ShowOnNewFolder()
+         folder = frm.txtTemp.Text
          frm.cmdInstallWin.PerformClick()
          Assert.Equal("msiExec ExitCode: 0", frm.txtStatus.Text)
       End Using

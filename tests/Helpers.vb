@@ -1,10 +1,18 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>
-''' Answers the next modal dialog: a Timer, started before the click, clicks the button with the
-''' given text on the first open form that is not the window itself.
-''' </summary>
-Module Dialogs
+Module Helpers
+   ''' <summary>A new window, shown, with its folder box on a new empty folder.</summary>
+   Function ShowOnNewFolder() As frmInstall
+      Dim frm As New frmInstall
+      frm.Show()
+      frm.txtTemp.Text = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Path.GetRandomFileName)).FullName
+      Return frm
+   End Function
+
+   ''' <summary>
+   ''' Answers the next modal dialog: a Timer, started before the click, clicks the button with the
+   ''' given text on the first open form that is not the window itself.
+   ''' </summary>
    Function Answer(owner As Form, buttonText As String) As Timer
       Dim t As New Timer With {.Interval = 300}
       AddHandler t.Tick,
