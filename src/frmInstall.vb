@@ -89,6 +89,7 @@ Public Class frmInstall
       If val = "" Then
          MsgBox(sMsgBox, MsgBoxStyle.Critical)
          writeLog(sMsgBox)
+         key.Close()
          Return ""
       End If
       GetAppInstallDirectory = val
@@ -195,8 +196,10 @@ Public Class frmInstall
       If CEAPPMGR_DIR = "" Then Exit Sub
 
       key = Registry.LocalMachine.OpenSubKey(CEAPPMGR_PATH)
-      sCEAppMgr = CStr(key.GetValue(""))
-      key.Close()
+      If Not key Is Nothing Then
+         sCEAppMgr = CStr(key.GetValue(""))
+         key.Close()
+      End If
       If sCEAppMgr = "" Then
          sMsgBox = "CEAPPMGR.EXE not found" & vbNewLine & vbNewLine
          sMsgBox = sMsgBox & "This program is part of Microsoft ActiveSync and is required for Smart Device installation"
@@ -213,11 +216,11 @@ Public Class frmInstall
       myProcess = Process.Start(sCEAppMgr, sArguments)
 
 
-      ' DoEvents keeps Close clickable; bClosed ends only the inner 6 × 1000 ms loop, and the
-      ' outer loop still waits for CEAPPMGR to exit.
+      ' DoEvents keeps Close clickable; once Close is clicked, bClosed ends the wait and leaves
+      ' CEAPPMGR running.
       While Not myProcess.HasExited
          For i = 0 To 5
-            If bClosed Then Exit For
+            If bClosed Then Exit Sub
             Application.DoEvents()
             Threading.Thread.Sleep(1000)
          Next
@@ -252,6 +255,7 @@ Public Class frmInstall
          writeLog("Install eVB3 runtime for Pocket PC 2002")
 
          installUsingCEAppMgr()
+         If bClosed Then Exit Sub
       ElseIf rval = MsgBoxResult.Cancel Then
          Exit Sub
       End If

@@ -3,19 +3,18 @@ Imports Microsoft.Win32
 Public Class DeviceInstallTests
    Shared ReadOnly Stubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs"))
    Const ActiveSyncKey As String = "SOFTWARE\Microsoft\Windows CE Services"
+   Const CeAppMgrKey As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\CEAPPMGR.EXE"
 
    Shared Sub New()
       ' A temporary registry store, never the machine's own: set before Mono's first registry use.
       Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath, Path.GetRandomFileName))
    End Sub
 
-   Private Shared Sub SetActiveSync(installed As Boolean)
-      If installed Then
-         Registry.LocalMachine.CreateSubKey(ActiveSyncKey).SetValue("InstalledDir", Stubs)
-         Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\CEAPPMGR.EXE").SetValue("", Path.Combine(Stubs, "CEAPPMGR.EXE"))
-      Else
-         Registry.LocalMachine.DeleteSubKeyTree(ActiveSyncKey, False)
-      End If
+   ''' <summary>Writes ActiveSync's two keys, CEAPPMGR.EXE at ceAppMgr, then deletes missingKey.</summary>
+   Private Shared Sub SetActiveSync(Optional ceAppMgr As String = "CEAPPMGR.EXE", Optional missingKey As String = Nothing)
+      Registry.LocalMachine.CreateSubKey(ActiveSyncKey).SetValue("InstalledDir", Stubs)
+      Registry.LocalMachine.CreateSubKey(CeAppMgrKey).SetValue("", Path.Combine(Stubs, ceAppMgr))
+      If missingKey IsNot Nothing Then Registry.LocalMachine.DeleteSubKeyTree(missingKey)
    End Sub
 
    ''' <summary>
@@ -39,7 +38,7 @@ Public Class DeviceInstallTests
    <InlineData("cmdInstallPPC", "Install for Pocket PC", "FP10-PPC1-CAB.ini")>
    <InlineData("cmdInstallWCE", "Install for Windows CE", "FP10-WCE1-CAB.ini")>
    Sub PocketPcAndWindowsCe_RunTheirIniThroughCeAppMgr(buttonName As String, heading As String, ini As String)
-      SetActiveSync(True)
+      SetActiveSync()
       Dim result = Click(buttonName)
       Assert.Equal("CEAppMgr ExitCode: 0", result.Status)
       Assert.Equal({heading, ini}, result.Steps)
@@ -47,18 +46,33 @@ Public Class DeviceInstallTests
 
    <Fact>
    Sub PocketPc2002_Yes_RunsEvb3ThenPackage()
-      SetActiveSync(True)
+      SetActiveSync()
       Dim result = Click("cmdInstallPPC2002", "Yes")
       Assert.Equal("CEAppMgr ExitCode: 0", result.Status)
       Assert.Equal({"Install eVB3 runtime for Pocket PC 2002", "eVB3-PPC2002-CAB.ini",
                     "Install for Pocket PC 2002", "FP10-PPC2002-CAB.ini"}, result.Steps)
    End Sub
 
+   <Fact>
+   Sub PocketPc2002_CloseWhileEvb3Runs_EndsTheWaitAndStartsNoMore()
+      Dim slowCeAppMgr As String = Path.Combine(Path.GetTempPath, Path.GetRandomFileName)
+      File.WriteAllText(slowCeAppMgr, "#!/bin/sh" & vbLf & "sleep 10" & vbLf)
+      Process.Start("chmod", "+x " & slowCeAppMgr).WaitForExit()
+      SetActiveSync(slowCeAppMgr)
+      Dim closing As Timer = Answer(Nothing, "Close", 2500)
+      Dim clock As Stopwatch = Stopwatch.StartNew
+      Dim result = Click("cmdInstallPPC2002", "Yes")
+      Assert.False(closing.Enabled, "Close was not clicked")
+      Assert.InRange(clock.Elapsed.TotalSeconds, 0, 8)
+      Assert.Equal({"Install eVB3 runtime for Pocket PC 2002", "eVB3-PPC2002-CAB.ini"}, result.Steps)
+   End Sub
+
    <Theory>
-   <InlineData(True, "cmdInstallPPC2002", "Cancel")>
-   <InlineData(False, "cmdInstallPPC", "OK")>
-   Sub CancelOrNoActiveSync_RunsNothing(activeSync As Boolean, buttonName As String, reply As String)
-      SetActiveSync(activeSync)
+   <InlineData(Nothing, "cmdInstallPPC2002", "Cancel")>
+   <InlineData(ActiveSyncKey, "cmdInstallPPC", "OK")>
+   <InlineData(CeAppMgrKey, "cmdInstallWCE", "OK")>
+   Sub CancelOrNoActiveSyncOrCeAppMgr_RunsNothing(missingKey As String, buttonName As String, reply As String)
+      SetActiveSync(missingKey:=missingKey)
       Dim result = Click(buttonName, reply)
       Assert.Equal("", result.Status)
       Assert.DoesNotContain(result.Steps, Function(s) s.EndsWith(".ini"))

@@ -11,10 +11,10 @@ Module Helpers
 
    ''' <summary>
    ''' Answers the next modal dialog: a Timer, started before the click, clicks the button with the
-   ''' given text on the first open form that is not the window itself.
+   ''' given text on the first open form that is not owner (with owner Nothing, on any open form).
    ''' </summary>
-   Function Answer(owner As Form, buttonText As String) As Timer
-      Dim t As New Timer With {.Interval = 300}
+   Function Answer(owner As Form, buttonText As String, Optional interval As Integer = 300) As Timer
+      Dim t As New Timer With {.Interval = interval}
       AddHandler t.Tick,
          Sub()
             For Each f As Form In Application.OpenForms
