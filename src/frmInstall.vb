@@ -139,7 +139,7 @@ Public Class frmInstall
    End Sub
 
    Private Sub cmdInstallWin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInstallWin.Click
-      Const sActiveSync As String = "msiexec"
+      Const sMsiExec As String = "msiexec"
       Dim myProcess As Process
 
       Dim sArguments As String
@@ -157,10 +157,10 @@ Public Class frmInstall
       writeFilesToTempDir(TEMP_PATH)
 
       sArguments = " /i """ & Path.Combine(TEMP_PATH, WIN_MSI_FILE) & """"
-      txtStatus.Text = "Running: " & sActiveSync & " " & sArguments
-      writeLog("Running: " & sActiveSync & " " & sArguments)
+      txtStatus.Text = "Running: " & sMsiExec & " " & sArguments
+      writeLog("Running: " & sMsiExec & " " & sArguments)
 
-      myProcess = Process.Start(sActiveSync, sArguments)
+      myProcess = Process.Start(sMsiExec, sArguments)
 
       ' HasExited is only checked again after the full inner loop of 100 × 2000 ms = 200 s, so the
       ' exit code can appear up to 200 s after msiexec ends.
