@@ -143,8 +143,6 @@ Public Class frmInstall
       Dim myProcess As Process
 
       Dim sArguments As String
-      Dim sActiveSyncDir As String
-      Dim sPathQot As String = """"
       Dim i As Integer
 
       ' Read again on every click, so an edited or browsed folder takes effect on the next
@@ -182,8 +180,6 @@ Public Class frmInstall
       Dim myProcess As Process
       Dim sCEAppMgr As String
       Dim sArguments As String
-      Dim sActiveSyncDir As String
-      Dim sPathQot As String = """"
       Dim sMsgBox As String
       Dim i As Integer
       Dim key As RegistryKey
